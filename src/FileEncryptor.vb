@@ -116,5 +116,26 @@ Public Class FileEncryptor
         End Try
     End Function
 #End Region
+#Region "Buttons"
+    Private Function ChooseFiles(ByRef strInputFile As String, ByRef strOutputFile As String) As Boolean
+        Dim dlgOpen As New OpenFileDialog ' The Input file
+        Dim dlgSave As New SaveFileDialog ' The Output file
+        If dlgOpen.ShowDialog() <> DialogResult.OK Then Return False
+        strInputFile = dlgOpen.FileName
+        If dlgSave.ShowDialog() <> DialogResult.OK Then Return False
+        strOutputFile = dlgSave.FileName
+        Return True
+    End Function
+    Private Sub btnEncrypt_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnEncrypt.Click
+        If ChooseFiles(strFileToEncrypt, strOutputEncrypt) Then
+            EncryptOrDecryptFile(strFileToEncrypt, strOutputEncrypt, CreateKey(txtPassword.Text), CreateIV(txtPassword.Text), CryptoAction.ActionEncrypt)
+        End If
+    End Sub
+    Private Sub btnDecrypt_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDecrypt.Click
+        If ChooseFiles(strFileToDecrypt, strOutputDecrypt) Then
+            EncryptOrDecryptFile(strFileToDecrypt, strOutputDecrypt, CreateKey(txtPassword.Text), CreateIV(txtPassword.Text), CryptoAction.ActionDecrypt)
+        End If
+    End Sub
+#End Region
 
 End Class

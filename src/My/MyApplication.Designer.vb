@@ -4,5 +4,13 @@ Option Explicit On
 Namespace My
     
     Partial Friend Class MyApplication
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.Crypto.FileEncryptor
+        End Sub
     End Class
 End Namespace
