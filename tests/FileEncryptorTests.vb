@@ -3,8 +3,18 @@ Imports Crypto
 Public Class FileEncryptorTests
     Private ReadOnly dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
 
+    Private boxTitle As String ' The title of the box that the last Run closed, if any
+
+    ' Runs the job from file input to file output; a box that it shows is closed and its title kept
     Private Function Run(ByVal input As String, ByVal output As String, ByVal password As String, ByVal action As FileEncryptor.CryptoAction) As String
-        Using form As New FileEncryptor()
+        boxTitle = Nothing
+        Using form As New FileEncryptor(), closer As New Timer With {.Interval = 500}
+            AddHandler closer.Tick, Sub()
+                                        Dim box = Application.OpenForms(Application.OpenForms.Count - 1)
+                                        boxTitle = box.Text
+                                        box.Close()
+                                    End Sub
+            closer.Start()
             form.EncryptOrDecryptFile(Path.Combine(dir, input), Path.Combine(dir, output), form.CreateKey(password), form.CreateIV(password), action)
         End Using
         Return Path.Combine(dir, output)
@@ -33,16 +43,7 @@ Public Class FileEncryptorTests
     Public Sub DecryptWithAnotherPasswordShowsTheErrorBox()
         File.WriteAllText(Path.Combine(dir, "plain"), "some text to encrypt")
         Run("plain", "enc", "secret", FileEncryptor.CryptoAction.ActionEncrypt)
-        Dim title As String = Nothing
-        Using closer As New Timer With {.Interval = 500}
-            AddHandler closer.Tick, Sub()
-                                        Dim box = Application.OpenForms(Application.OpenForms.Count - 1)
-                                        title = box.Text
-                                        box.Close()
-                                    End Sub
-            closer.Start()
-            Run("enc", "dec", "wrong", FileEncryptor.CryptoAction.ActionDecrypt)
-        End Using
-        Assert.Equal("Error ...", title)
+        Run("enc", "dec", "wrong", FileEncryptor.CryptoAction.ActionDecrypt)
+        Assert.Equal("Error ...", boxTitle)
     End Sub
 End Class
