@@ -1,5 +1,3 @@
-Imports Crypto
-
 Public Class FileEncryptorTests
     Private ReadOnly dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
 
