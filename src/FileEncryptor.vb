@@ -107,7 +107,7 @@ Public Class FileEncryptor
             fsInput.Close()
             fsOutput.Close()
         Catch ex As Exception
-            MsgBox("Error : The password is wrong (Maybe)", MsgBoxStyle.Critical, Title:="Error ...")
+            MsgBox("Error : The password is wrong (Maybe)" & vbCrLf & ex.Message, MsgBoxStyle.Critical, Title:="Error ...")
             System.Threading.Thread.Sleep("1000")
             System.IO.File.Delete("tmp.tmp")
         Finally
