@@ -108,7 +108,7 @@ Public Class FileEncryptor
             fsOutput.Close()
         Catch ex As Exception
             MsgBox("Error : The password is wrong (Maybe)" & vbCrLf & ex.Message, MsgBoxStyle.Critical, Title:="Error ...")
-            System.Threading.Thread.Sleep("1000")
+            System.Threading.Thread.Sleep(1000)
             System.IO.File.Delete("tmp.tmp")
         Finally
             If fsInput IsNot Nothing Then fsInput.Close()
